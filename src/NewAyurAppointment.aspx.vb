@@ -7,6 +7,7 @@ Imports Cylaza.Mediware.CAS.Core
 
 Public Class NewAyurAppointment
     Inherits System.Web.UI.Page
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Protected WithEvents ScriptManager1 As Global.System.Web.UI.ScriptManager
     Protected WithEvents txtSearchPatientID As Global.System.Web.UI.HtmlControls.HtmlInputText

@@ -1451,7 +1451,7 @@ Public Class ayurveda_newayurappointment_aspx
         AppRightDiv = ctrl
         ctrl.ID = "AppRightDiv"
         CType(ctrl, IAttributeAccessor).SetAttribute("class", "LGBorder")
-        CType(ctrl, IAttributeAccessor).SetAttribute("style", "height: 97%;color:black;box-shadow:none;color:black;top:2px;")
+        CType(ctrl, IAttributeAccessor).SetAttribute("style", "height: 97%;color:black;box-shadow:none;top:2px;")
         Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(10578, 285, True))
         Dim appDate As HtmlGenericControl = __BuildControllblAppDate()
