@@ -32,6 +32,7 @@ mysql "$db" < src/Database/schema.sql
 mysql "$db" < src/Database/sample.sql
 
 dotnet build src -nologo -v:q
+[ "$mode" = test ] && dotnet build tests -nologo -v:q
 sed -i "s/Database=ayurveda;/Database=$db;/" site/Web.config
 
 # The site: fastcgi-mono-server4 on a local socket, nginx in front of it.
@@ -65,8 +66,7 @@ url="http://127.0.0.1:$port"
 curl -s -m 120 -o /dev/null "$url/Login.aspx" || true
 
 if [ "$mode" = test ]; then
-    dotnet build tests -nologo -v:q
-    SITE_URL=$url mono "$(find ~/.nuget/packages/xunit.runner.console/2.9.3 -name xunit.console.exe -path '*net48*')" tests/bin/Debug/net48/Tests.dll | tee /tmp/ayurveda-tests.log
+    SITE_URL=$url mono "$(find ~/.nuget/packages/xunit.runner.console/2.9.3 -name xunit.console.exe -path '*/net48/*')" tests/bin/Debug/net48/Tests.dll | tee /tmp/ayurveda-tests.log
 else
     echo "Sign in (user code, hospital code 01, outlet and bill counter codes of your choice), then book on the sample date:"
     echo "$url/Ayurveda/NewAyurAppointment.aspx?Ecode=M01&Date=15/01/2027&Time=09:30-15&AE=A"

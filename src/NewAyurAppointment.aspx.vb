@@ -198,7 +198,7 @@ Public Class NewAyurAppointment
                             totYears = totYears - 1
                             totMonths = 12 + totMonths
                         End If
-                        totDays = DateDiff(DateInterval.Month, _dateOfBirth.AddYears(totYears).AddMonths(totMonths), Date.Today)
+                        totDays = DateDiff(DateInterval.Day, _dateOfBirth.AddYears(totYears).AddMonths(totMonths), Date.Today)
                         txtAgeDays.Value = totDays
                         txtAgeMonths.Value = totMonths
                         txtAgeYears.Value = totYears
@@ -889,7 +889,7 @@ Public Class NewAyurAppointment
                     totYears = totYears - 1
                     totMonths = 12 + totMonths
                 End If
-                totDays = DateDiff(DateInterval.Month, _dateOfBirth.AddYears(totYears).AddMonths(totMonths), Date.Today)
+                totDays = DateDiff(DateInterval.Day, _dateOfBirth.AddYears(totYears).AddMonths(totMonths), Date.Today)
                 txtAgeDays.Value = totDays
                 txtAgeMonths.Value = totMonths
                 txtAgeYears.Value = totYears

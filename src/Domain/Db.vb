@@ -6,8 +6,10 @@ Namespace Cylaza.Mediware.CAS.Domain
 
     ''' <summary>The database of the Domain classes: connection string "CAS"; values are parameters @p0, @p1, … in order.</summary>
     Friend Module Db
+        Private ReadOnly ConnectionString As String = ConfigurationManager.ConnectionStrings("CAS").ConnectionString
+
         Friend Function Connect() As MySqlConnection
-            Dim cn As New MySqlConnection(ConfigurationManager.ConnectionStrings("CAS").ConnectionString)
+            Dim cn As New MySqlConnection(ConnectionString)
             cn.Open()
             Return cn
         End Function
