@@ -36,7 +36,7 @@ dotnet build src -nologo -v:q
 sed -i "s/Database=ayurveda;/Database=$db;/" site/Web.config
 
 # The site: fastcgi-mono-server4 on a local socket, nginx in front of it.
-pkill -f "fastcgi-mono-server4.exe.*$top/site" || true
+pkill -f "fastcgi-mono-server4.exe.*ayurveda-fastcgi.socket" || true
 [ -f /tmp/ayurveda-nginx.pid ] && kill "$(cat /tmp/ayurveda-nginx.pid)" 2>/dev/null || true
 sleep 1
 cat > /tmp/ayurveda-nginx.conf <<CONF
