@@ -48,6 +48,7 @@ http {
     server {
         listen 127.0.0.1:$port;
         root $top/site;
+        location = /favicon.ico { return 204; }
         location / {
             include /etc/nginx/fastcgi_params;
             fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
