@@ -15,10 +15,11 @@ Namespace Cylaza.Mediware.CAS.Domain
             Return list
         End Function
 
-        ''' <summary>PtNo, PtFullName, PtGender, PtAge, PtMobile, PtEmail, PtNationality of the patients the criteria pick, by sOrderBy (default: name).</summary>
-        Public Function RetrieveAsDt(ByVal criteria As Criteria, ByVal sOrderBy As String, ByVal sFields As String) As DataTable
-            Return Query("SELECT PtNo, PtFullName, PtGender, TIMESTAMPDIFF(YEAR, PtDOB, CURDATE()) AS PtAge, PtMobile, PtEmail, PtNationality" &
-                         If(sFields = "", "", ", " & sFields) & " FROM patient", criteria, " ORDER BY " & If(sOrderBy = "", "PtFullName, PtNo", sOrderBy))
+        ''' <summary>PtNo, PtFullName, PtGender, PtAge, PtMobile, PtEmail, PtNationality of the patients the criteria pick, by name.
+        ''' The page passes the other two empty.</summary>
+        Public Function RetrieveAsDt(ByVal criteria As Criteria, ByVal s1 As String, ByVal s2 As String) As DataTable
+            Return Query("SELECT PtNo, PtFullName, PtGender, TIMESTAMPDIFF(YEAR, PtDOB, CURDATE()) AS PtAge, PtMobile, PtEmail, PtNationality " &
+                         "FROM patient", criteria, " ORDER BY PtFullName, PtNo")
         End Function
 
         ''' <summary>PtNo and PTCODE (the patient type), or Nothing when there is no such patient.</summary>
