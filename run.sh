@@ -20,9 +20,15 @@ if [ -n "$missing" ]; then
 fi
 
 if ! mysqladmin ping --silent 2>/dev/null; then
+    # A server that does not answer goes first, with the pid file and socket that a killed one leaves behind.
+    pkill -x mariadbd || true
+    for _ in $(seq 30); do pgrep -x mariadbd >/dev/null || break; sleep 1; done
+    pkill -9 -x mariadbd || true
     mkdir -p /run/mysqld && chown mysql:mysql /run/mysqld
-    (setsid mysqld_safe </dev/null >/dev/null 2>&1 &)
-    for _ in $(seq 60); do mysqladmin ping --silent 2>/dev/null && break; sleep 1; done
+    rm -f /run/mysqld/mysqld.pid /run/mysqld/mysqld.sock
+    setsid mariadbd --user=mysql --log-error=/tmp/ayurveda-mariadb.log </dev/null >/dev/null 2>&1 &
+    for _ in $(seq 120); do mysqladmin ping --silent 2>/dev/null && break; sleep 1; done
+    mysqladmin ping --silent 2>/dev/null || { tail -30 /tmp/ayurveda-mariadb.log; exit 1; }
 fi
 mysql -e "CREATE DATABASE IF NOT EXISTS $db;
     CREATE USER IF NOT EXISTS 'ayurveda'@'localhost' IDENTIFIED BY 'ayurveda';
