@@ -183,7 +183,7 @@ Public Class NewAyurAppointment
                     txtFirstName.Value = _AyurDto.PatientName.Trim()
                     txtMobile.Value = _AyurDto.Mobile
                     txtEmail.Value = _AyurDto.Email
-                    txtAddress.Value = _AyurDto.Address1
+                    txtAddress.Value = _AyurDto.Address1 & If(_AyurDto.Address2 <> "", "," & _AyurDto.Address2, "")
                     txtRemarks.Value = _AyurDto.Remarks
                     txtDOB.Value = _AyurDto.DOB.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
                     Dim _dateOfBirth As Date
@@ -194,6 +194,7 @@ Public Class NewAyurAppointment
                         Dim totDays As Long
                         totYears = DateDiff(DateInterval.Year, _dateOfBirth, Date.Today)
                         totMonths = DateDiff(DateInterval.Month, _dateOfBirth.AddYears(totYears), Date.Today)
+                        If _dateOfBirth.AddYears(totYears).AddMonths(totMonths) > Date.Today Then totMonths = totMonths - 1
                         If (totMonths < 0) Then
                             totYears = totYears - 1
                             totMonths = 12 + totMonths
@@ -267,8 +268,8 @@ Public Class NewAyurAppointment
                                  Join PD_CODE In pProcedures
                                     On row.Field(Of String)("PD_CODE") _
                                     Equals PD_CODE
-                                 Select row).CopyToDataTable()
-                        If dtserialswithlocaladdomatch.Rows.Count <> dtProcedures.Rows.Count Then
+                                 Select row).ToList()
+                        If dtserialswithlocaladdomatch.Count <> dtProcedures.Rows.Count Then
                             RptProcedure.DataSource = dtl
                             RptProcedure.DataBind()
                         End If
@@ -468,6 +469,8 @@ Public Class NewAyurAppointment
             AppSearch.Visible = True
             AppSearch.Style("Display") = "block"
         Catch ex As Exception
+            _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            ShowMessage("Failed to Search Patient.")
             dtPatients.Dispose()
         End Try
     End Sub
@@ -617,7 +620,7 @@ Public Class NewAyurAppointment
 
 
     Public Function IsEmail(ByVal email As String) As Boolean
-        Static emailRegex As New System.Text.RegularExpressions.Regex("^[_a-z0-9-]+(.[a-z0-9-]+)@[a-z0-9-]+(.[a-z0-9-]+)*(.[a-z]{2,4})$")
+        Static emailRegex As New System.Text.RegularExpressions.Regex("^[_a-z0-9-]+(.[a-z0-9-]+)*@[a-z0-9-]+(.[a-z0-9-]+)*(.[a-z]{2,4})$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Return emailRegex.IsMatch(email)
     End Function
 
@@ -718,9 +721,9 @@ Public Class NewAyurAppointment
                 If Not _pateientDto Is Nothing Then
                     _AyurDto.Address1 = _pateientDto.PrAdd1
                     _AyurDto.Address2 = _pateientDto.PrAdd2
-                ElseIf Not sAddress Is Nothing And sAddress.Length > 1 Then
+                ElseIf Not sAddress Is Nothing And sAddress.Length > 0 Then
                     _AyurDto.Address1 = sAddress(0)
-                    _AyurDto.Address2 = sAddress(1)
+                    If sAddress.Length > 1 Then _AyurDto.Address2 = sAddress(1)
                 End If
                 _genFun.ConvertToDate(txtDOB.Value, _AyurDto.DOB, "dd/MM/yyyy")
                 _AyurDto.DayAge = txtAgeDays.Value
@@ -795,10 +798,11 @@ Public Class NewAyurAppointment
                     _genFun.RunScript(Me, "ShowError('Info','Data saved successfully');", True)
                     _genFun.RunScript(Me, "setTimeout(function(){window.parent.$('#AppointmentDiv').dialog('close') }, 2000);", False)
                 Else
-                    _genFun.RunScript(Me, "ShowError('Error','" + Id + "')", False)
+                    _genFun.RunScript(Me, "ShowError('Error','" + HttpUtility.JavaScriptStringEncode(Id) + "')", False)
                 End If
             Catch ex As Exception
                 _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+                _genFun.RunScript(Me, "ShowError('Error','Failed to Save Appointment.')", False)
             End Try
         End If
     End Sub
@@ -821,6 +825,7 @@ Public Class NewAyurAppointment
         cmbSalutation.DataTextField = "SaAlias"
         cmbSalutation.DataValueField = "SaCode"
         cmbSalutation.DataBind()
+        cmbSalutation.Items.Insert(0, New ListItem("--Select--", 0))
         If bln > 0 Then
             ShowMessage("Patient already entered in Death register unable to take appointment")
             SearchListDiv.Style("Display") = "none"
@@ -885,6 +890,7 @@ Public Class NewAyurAppointment
                 Dim totDays As Long
                 totYears = DateDiff(DateInterval.Year, _dateOfBirth, Date.Today)
                 totMonths = DateDiff(DateInterval.Month, _dateOfBirth.AddYears(totYears), Date.Today)
+                If _dateOfBirth.AddYears(totYears).AddMonths(totMonths) > Date.Today Then totMonths = totMonths - 1
                 If (totMonths < 0) Then
                     totYears = totYears - 1
                     totMonths = 12 + totMonths
@@ -930,7 +936,7 @@ Public Class NewAyurAppointment
                 If _PatientBLL.GetPatientMessage(_PatientDto.PtNo.Trim, Msg) Then
                     If Msg.Trim.Length > 0 Then
                         btnSaveAppointment.Visible = False
-                        RunScript("$('#divPMessage').html('" & StrConv(Msg, VbStrConv.ProperCase) & "');")
+                        RunScript("$('#divPMessage').html('" & HttpUtility.JavaScriptStringEncode(HttpUtility.HtmlEncode(StrConv(Msg, VbStrConv.ProperCase))) & "');")
                         RunScript("$('#divPatientMessage').show();")
                         RunScript("$('#btnMsgOK').hide();")
                         RunScript("$('#btnMsgClose').show();")
@@ -939,7 +945,7 @@ Public Class NewAyurAppointment
                 Else
                     If Msg.Trim.Length > 0 Then
                         btnSaveAppointment.Visible = True
-                        RunScript("$('#divPMessage').html('" & StrConv(Msg, VbStrConv.ProperCase) & "').show();")
+                        RunScript("$('#divPMessage').html('" & HttpUtility.JavaScriptStringEncode(HttpUtility.HtmlEncode(StrConv(Msg, VbStrConv.ProperCase))) & "').show();")
                         RunScript("$('#divPatientMessage').show();")
                         RunScript("$('#btnMsgOK').show();")
                         RunScript("$('#btnMsgClose').hide();")
@@ -958,6 +964,7 @@ Public Class NewAyurAppointment
             cmbSalutation.Enabled = True
             cmbSalutation.Focus()
             _genFun.RunScript(Me, "Showdate();", False)
+            Return False
         End If
         If txtFirstName.Value.Trim.ToUpper.Length = 0 Then
             _genFun.RunScript(Me, "ShowError('Warning','Please Enter Patient Name')", False)

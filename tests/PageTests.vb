@@ -102,6 +102,7 @@ Public Class PageTests
         Assert.Contains("id=""btnSaveAppointment""", Page.Html)
         Page.Get(PageClient.NewBookingUrl)
         Choose("AY00000015")
+        Assert.Contains("$('#divPMessage').html('Outstanding Dues, Contact Billing&#39;s Desk');", Page.Html)
         Assert.Contains("$('#btnMsgClose').show();", Page.Html)
         Assert.DoesNotContain("id=""btnSaveAppointment""", Page.Html)
         Page.Get(PageClient.NewBookingUrl)
@@ -156,25 +157,26 @@ Public Class PageTests
     <Fact>
     Public Sub SaveValidatesThenStoresTheBooking()
         Page.SignIn("/Ayurveda/NewAyurAppointment.aspx?Ecode=M02&Date=15/01/2027&Time=13:00-30&AE=A")
-        Dim steps = {({"txtFirstName", "", "Asha Kumar", "Please Enter Patient Name"}), ({"txtMobile", "", "+9681234567", "Please Enter Mobile Number"}),
-                     ({"txtDOB", "", "01/06/1990", "Please Enter DOB"}), ({"txtEmail", "asha@", "asha@example.com", "Please Enter a Valid Email ID"}),
+        Dim steps = {({"cmbSalutation", "0", "S03", "Please Select Title"}), ({"txtFirstName", "", "Asha Kumar", "Please Enter Patient Name"}),
+                     ({"txtMobile", "", "+9681234567", "Please Enter Mobile Number"}), ({"txtDOB", "", "01/06/1990", "Please Enter DOB"}),
+                     ({"txtEmail", "asha@", "As@example.com", "Please Enter a Valid Email ID"}),
                      ({"cmbProcedure", "0", "0", "Please Select a Procedure"}), ({"DdlGender", "--Select--", "F", "Please Select a Gender"})}
         Dim form As New Dictionary(Of String, String)
         For Each [step] As String() In steps
             form([step](0)) = [step](1)
             Page.PostBack("btnSaveAppointment", form)
             Assert.Contains([step](3), Page.Html)
-            If [step](0) = "txtFirstName" Then Assert.Contains("Please Select Title", Page.Html)
             form([step](0)) = [step](2)
             If [step](0) = "cmbProcedure" Then AddProcedure("P202")
         Next
-        form("cmbSalutation") = "S03"
+        form("txtAddress") = "Kochi"
         form("cmbDoctor") = "D03"
         Page.PostBack("btnSaveAppointment", form)
         Assert.Contains("ShowError('Info','Data saved successfully');", Page.Html)
         Dim saved As AyurvedaDto = BookingAt("M02", 1300)
         Assert.Equal("", saved.PatientNo)
         Assert.Equal("Asha Kumar", saved.PatientName)
+        Assert.Equal("Kochi", saved.Address1)
         Assert.Equal(New Date(2027, 1, 15, 13, 30, 0), saved.ToTime)
         Assert.Equal("D03", saved.DoCode)
         Assert.Equal("P202", Procedures(saved.BK_SlNo))
@@ -205,9 +207,14 @@ Public Class PageTests
         Assert.Contains("Reserved", Page.Text("AppHistoryGrid"))
         Assert.DoesNotContain("id=""AppSearch""", Page.Html)
 
-        Page.PostBack("btnSaveAppointment", New Dictionary(Of String, String) From {{"txtRemarks", "Edited sitting"}, {"cmbSlotTimeTo", "09:30"}})
+        ' Born 30 years ago tomorrow: 29 years, 11 months and some days old.
+        Dim dob As Date = Date.Today.AddDays(1).AddYears(-30)
+        Page.PostBack("btnSaveAppointment", New Dictionary(Of String, String) From {{"txtRemarks", "Edited sitting"}, {"cmbSlotTimeTo", "09:30"}, {"txtDOB", dob.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)}})
         Assert.Contains("Data saved successfully", Page.Html)
         Assert.Equal("Edited sitting", Ayur.GetAppoinmentDTO(2).Remarks)
+        Page.Get(Page.Url)
+        fields = Page.FormFields(True)
+        Assert.Equal({"29", "11", CStr(DateDiff(DateInterval.Day, dob.AddYears(29).AddMonths(11), Date.Today))}, {fields("txtAgeYears"), fields("txtAgeMonths"), fields("txtAgeDays")})
         Assert.Equal("P101,P102", Procedures(2))
         Assert.Equal(2, Ayur.GetMachineAppointmentHistory("AY00000001", New Date(2027, 1, 15), 500, False).Rows.Count)
     End Sub
@@ -227,7 +234,7 @@ Public Class PageTests
         Page.Get("/Ayurveda/NewAyurAppointment.aspx?Ecode=M02&Date=15/01/2027&Time=10:30-30&AE=E&AppSerial=5&AppLhCode=01&CopyMode=X")
         Page.PostBack("btnSaveAppointment")
         Assert.Contains("Data saved successfully", Page.Html)
-        Assert.Equal("P201", Procedures(BookingAt("M02", 1030).BK_SlNo))
+        Assert.Equal("P201,P202,P203", Procedures(BookingAt("M02", 1030).BK_SlNo))
         Assert.True(Ayur.GetAppoinmentDTO(5).Cancelled)
     End Sub
 

@@ -27,7 +27,7 @@ INSERT INTO patient (PtNo,SaCode,PtFullName,PtGender,PtDOB,PtMobile,PtEmail,PtNa
     ('AY00000015','S01','Suresh Pillai','M','1978-02-20','9847000015','','Indian','','','PT1'),
     ('AY00000016','S02','Lakshmi Iyer','F','1982-11-11','9847000016','lakshmi.iyer@example.com','Indian','','','PT1');
 INSERT INTO death_register VALUES ('AY00000014','2026-10-01');
-UPDATE patient SET PtMessage='outstanding dues, contact billing', PtMessageBlock='Y' WHERE PtNo='AY00000015';
+UPDATE patient SET PtMessage='outstanding dues, contact billing''s desk', PtMessageBlock='Y' WHERE PtNo='AY00000015';
 UPDATE patient SET PtMessage='allergic to sesame oil', PtMessageBlock='N' WHERE PtNo='AY00000016';
 INSERT INTO booking (BK_SLNO,HO_CODE,EQ_CODE,EQ_TYPE_CODE,BookDate,FromTime,ToTime,PtNo,SaCode,Salutation,PatientName,Gender,DOB,
     Mobile,Email,Address1,Address2,DoCode,Remarks,UserCode,BOOK_CANCEL) VALUES
@@ -41,5 +41,5 @@ INSERT INTO booking (BK_SLNO,HO_CODE,EQ_CODE,EQ_TYPE_CODE,BookDate,FromTime,ToTi
         '9847000004','divya.nair@example.com','','','D01','','admin','Y'),
     (5,'01','M02','T02','2027-01-15','2027-01-15 10:00','2027-01-15 11:00','AY00000003','S01','Mr.','Chandran Nair','M','1952-11-23',
         '9847000003','','4 Beach Road','','D04','','admin','N');
-INSERT INTO booking_procedure VALUES (1,'P101','admin'),(2,'P101','admin'),(2,'P102','admin'),(3,'P103','admin'),(4,'P101','admin'),(5,'P201','admin');
+INSERT INTO booking_procedure VALUES (1,'P101','admin'),(2,'P101','admin'),(2,'P102','admin'),(3,'P103','admin'),(4,'P101','admin'),(5,'P201','admin'),(5,'P202','admin'),(5,'P203','admin');
 INSERT INTO slot_block VALUES ('M01','2027-01-15','12:30','13:00','N'),('M01','2027-01-15','08:00','08:30','Y');
