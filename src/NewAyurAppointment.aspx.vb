@@ -90,8 +90,7 @@ Public Class NewAyurAppointment
     Private _AyurDto As New AyurvedaDto
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim sessionGenFun As New GenFunction
-        sessionGenFun.CheckSession()
+        _genFun.CheckSession()
         AppHistoryDiv.Visible = False
         Dim dtstart As Date
         Dim dtend As Date
@@ -154,11 +153,11 @@ Public Class NewAyurAppointment
                             End If
                             Dim _PatientBLL As New PatientBLL
                             Dim pPatientTypeCode As String = ""
-                            Dim pday As New DataTable
+                            Dim dtPatient As New DataTable
                             Dim dtPatientType As New DataTable
-                            pday = _PatientBLL.GetPatientById(_AyurDto.PatientNo.ToString().ToString().Trim(), "", "", "", "")
-                            If Not IsNothing(pday) Then
-                                pPatientTypeCode = pday.Rows(0)("PTCODE").ToString()
+                            dtPatient = _PatientBLL.GetPatientById(_AyurDto.PatientNo.ToString().Trim(), "", "", "", "")
+                            If Not IsNothing(dtPatient) Then
+                                pPatientTypeCode = dtPatient.Rows(0)("PTCODE").ToString()
                             End If
                             If pPatientTypeCode.Trim.Length > 0 Then
                                 dtPatientType = _PatientBLL.GetPatientType("", pPatientTypeCode)
@@ -263,13 +262,13 @@ Public Class NewAyurAppointment
                                                                                            Select row.Field(Of String)("PDCODE")
                                       )
 
-                        Dim dtserialswithlocaladdomatch =
+                        Dim otherProcedureRows =
                                 (From row In dtProcedures
                                  Join PD_CODE In pProcedures
                                     On row.Field(Of String)("PD_CODE") _
                                     Equals PD_CODE
                                  Select row).ToList()
-                        If dtserialswithlocaladdomatch.Count <> dtProcedures.Rows.Count Then
+                        If otherProcedureRows.Count <> dtProcedures.Rows.Count Then
                             RptProcedure.DataSource = dtl
                             RptProcedure.DataBind()
                         End If
@@ -313,7 +312,6 @@ Public Class NewAyurAppointment
     End Sub
 
     Protected Sub cmbSlotTimeTo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSlotTimeTo.SelectedIndexChanged
-        Dim _genFun As New GenFunction
         Dim tmStartTime As Date
         Dim endTime As Date
         If cmbSlotTimeTo.SelectedIndex >= 0 Then
@@ -388,7 +386,7 @@ Public Class NewAyurAppointment
             Select Case e.CommandName
 
                 Case "DelProc"
-                    Dim index As Object = e.CommandArgument
+                    Dim procedureCode As Object = e.CommandArgument
                     Dim tempDt As New DataTable
                     Dim tmpRow As DataRow
                     tempDt.Columns.Add("PDCODE")
@@ -399,13 +397,12 @@ Public Class NewAyurAppointment
                         tmpRow.Item("PROCDNAME") = CType(RptProcedure.Items(i).FindControl("hidprocdname"), System.Web.UI.HtmlControls.HtmlInputHidden).Value
                         tempDt.Rows.Add(tmpRow)
                     Next
-                    Dim mDr As DataRow = tempDt.Select("[PDCODE]='" & index & "'").FirstOrDefault
+                    Dim mDr As DataRow = tempDt.Select("[PDCODE]='" & procedureCode & "'").FirstOrDefault
                     tempDt.Rows.Remove(mDr)
                     RptProcedure.DataSource = tempDt
                     RptProcedure.DataBind()
             End Select
         Catch ex As Exception
-            Dim _genFun As New GenFunction
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
@@ -415,12 +412,10 @@ Public Class NewAyurAppointment
         Dim _Criteria As New Criteria
         Dim dt As Date
         Dim dtPatients As New DataTable
-        Dim _genFun As New GenFunction
         Try
             _Criteria.Clear()
             If txtSearchPatientID.Value.Trim.Length > 0 Then
-                Dim _PatientBLL1 As New PatientBLL
-                txtSearchPatientID.Value = _PatientBLL1.PatientNumberConvert(txtSearchPatientID.Value.Trim)
+                txtSearchPatientID.Value = _PatientBLL.PatientNumberConvert(txtSearchPatientID.Value.Trim)
                 RunScript("$('#txtSearchPatientID').val('" & HttpUtility.JavaScriptStringEncode(txtSearchPatientID.Value) & "')")
                 _Criteria.Add("PtNo", "=", txtSearchPatientID.Value.Trim, "AND")
             End If
@@ -476,15 +471,14 @@ Public Class NewAyurAppointment
     End Sub
 
 
-    Private Function FillFreeSlots(ByVal sDate As String, ByVal sMachines As String, ByVal sStartTime As String, ByVal sMode As String, Optional ByVal nAppSerial As Long = 0) As IEnumerable
-        Dim _genFun As New GenFunction
+    Private Function FillFreeSlots(ByVal sDate As String, ByVal sMachineCode As String, ByVal sStartTime As String, ByVal sMode As String, Optional ByVal nAppSerial As Long = 0) As IEnumerable
         Dim _ScheduleBLL As New ScheduleBLL
         Dim localCssdBll As New CssdBLL
         Dim _AppointmentBLL As New AppointmentBLL
-        Dim dbTable As New DataTable
-        Dim dbTable1 As New DataTable
+        Dim dtSchedule As New DataTable
+        Dim dtBookings As New DataTable
         Dim _AppBlockBLL As New AppBlockBLL
-        Dim dbTable2 As New DataTable
+        Dim dtSlotBlocks As New DataTable
         Try
             Dim bStarted As Boolean
             Dim bEnd As Boolean
@@ -492,11 +486,11 @@ Public Class NewAyurAppointment
             Dim listitems As New List(Of String)
             Dim nSlotDur As Integer
             Dim nRow As DataRow
-            Dim appservers As String
+            Dim sFilter As String
             Dim dr() As DataRow
             Dim slotblockdrr() As DataRow
             Dim brk_dr() As DataRow
-            Dim slotBlockRow() As DataRow
+            Dim bookedRows() As DataRow
             sStartTime = sStartTime.Substring(0, 5)
             If sDate = "" Then
                 dtStartDate = Date.Today
@@ -504,15 +498,15 @@ Public Class NewAyurAppointment
                 If Not _genFun.ConvertToDate(sDate, dtStartDate, "dd/MM/yyyy") Then dtStartDate = Date.Today
             End If
             cmbSlotTimeTo.Items.Clear()
-            dbTable = (New CssdBLL).GetScheduleForMachine(sMachines, dtStartDate, dtStartDate, Session("HoCode"))
-            dbTable1 = AyurBll.GetAppointmentForMachine(sMachines, dtStartDate, dtStartDate)
-            dbTable2 = AyurBll.GetAppSlotBlockingForMachine(sMachines, dtStartDate, dtStartDate)
+            dtSchedule = (New CssdBLL).GetScheduleForMachine(sMachineCode, dtStartDate, dtStartDate, Session("HoCode"))
+            dtBookings = AyurBll.GetAppointmentForMachine(sMachineCode, dtStartDate, dtStartDate)
+            dtSlotBlocks = AyurBll.GetAppSlotBlockingForMachine(sMachineCode, dtStartDate, dtStartDate)
 
-            For Each Row As DataRow In dbTable.Rows
+            For Each Row As DataRow In dtSchedule.Rows
                 Dim dtFromTime As Date = CType(Row("FromTime"), Date)
 
                 Do While dtFromTime <= Row("ToTime")
-                    appservers = ""
+                    sFilter = ""
                     If Row("ISBREAK") = "Y" Then
                         If dtFromTime >= Row("BreakStartTime") And dtFromTime < Row("BreakEndTime") Then
                             If bEnd Then
@@ -520,24 +514,24 @@ Public Class NewAyurAppointment
                                 Exit Do
                             End If
                         Else
-                            appservers = Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " >= [ApBk_AppNFrom] and "
-                            appservers = appservers & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " < [ApBk_AppNTo] "
-                            appservers = appservers & " and [BLOCK_CANCEL]='N' "
-                            brk_dr = dbTable2.Select(appservers)
+                            sFilter = Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " >= [ApBk_AppNFrom] and "
+                            sFilter = sFilter & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " < [ApBk_AppNTo] "
+                            sFilter = sFilter & " and [BLOCK_CANCEL]='N' "
+                            brk_dr = dtSlotBlocks.Select(sFilter)
                             If brk_dr.Count > 0 Then
                                 If bEnd Then
                                     bStarted = True
                                     Exit Do
                                 End If
                             Else
-                                appservers = "[EQ_CODE]='" & sMachines & "' and "
-                                appservers = appservers & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " >= [ApBk_AppNFrom] and "
-                                appservers = appservers & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " < [ApBk_AppNTo] "
-                                appservers = appservers & " and [BOOK_CANCEL]='N' "
+                                sFilter = "[EQ_CODE]='" & sMachineCode & "' and "
+                                sFilter = sFilter & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " >= [ApBk_AppNFrom] and "
+                                sFilter = sFilter & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " < [ApBk_AppNTo] "
+                                sFilter = sFilter & " and [BOOK_CANCEL]='N' "
                                 If sMode = "E" AndAlso nAppSerial > 0 Then
-                                    appservers = appservers & " and [BK_SLNO]<>" & nAppSerial
+                                    sFilter = sFilter & " and [BK_SLNO]<>" & nAppSerial
                                 End If
-                                dr = dbTable1.Select(appservers)
+                                dr = dtBookings.Select(sFilter)
                                 If dr.Count > 0 Then
                                     If bEnd Then
                                         bStarted = True
@@ -552,25 +546,25 @@ Public Class NewAyurAppointment
                             End If
                         End If
                     Else
-                        appservers = Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " >= [ApBk_AppNFrom] and "
-                        appservers = appservers & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " < [ApBk_AppNTo] "
-                        appservers = appservers & " and [BLOCK_CANCEL]='N' "
-                        slotblockdrr = dbTable2.Select(appservers)
+                        sFilter = Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " >= [ApBk_AppNFrom] and "
+                        sFilter = sFilter & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " < [ApBk_AppNTo] "
+                        sFilter = sFilter & " and [BLOCK_CANCEL]='N' "
+                        slotblockdrr = dtSlotBlocks.Select(sFilter)
                         If slotblockdrr.Count > 0 Then
                             If bEnd Then
                                 bStarted = True
                                 Exit Do
                             End If
                         Else
-                            appservers = "[EQ_CODE]='" & sMachines & "' and "
-                            appservers = appservers & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " >= [ApBk_AppNFrom] and "
-                            appservers = appservers & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " < [ApBk_AppNTo] "
-                            appservers = appservers & " and [BOOK_CANCEL]='N' "
+                            sFilter = "[EQ_CODE]='" & sMachineCode & "' and "
+                            sFilter = sFilter & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " >= [ApBk_AppNFrom] and "
+                            sFilter = sFilter & Val(dtFromTime.ToString("HHmm", CultureInfo.InvariantCulture)) & " < [ApBk_AppNTo] "
+                            sFilter = sFilter & " and [BOOK_CANCEL]='N' "
                             If sMode = "E" AndAlso nAppSerial > 0 Then
-                                appservers = appservers & " and [BK_SLNO]<>" & nAppSerial
+                                sFilter = sFilter & " and [BK_SLNO]<>" & nAppSerial
                             End If
-                            slotBlockRow = dbTable1.Select(appservers)
-                            If slotBlockRow.Count > 0 Then
+                            bookedRows = dtBookings.Select(sFilter)
+                            If bookedRows.Count > 0 Then
                                 If bEnd Then
                                     bStarted = True
                                     Exit Do
@@ -644,7 +638,6 @@ Public Class NewAyurAppointment
                 AppHistoryGrid.HeaderRow.Cells(4).Visible = True
             End If
         Catch ex As Exception
-            Dim _genFun As New GenFunction
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
@@ -690,19 +683,19 @@ Public Class NewAyurAppointment
         ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
     End Sub
     Sub SaveAppoinment()
-        Dim _pateientDto As New PatientDto
+        Dim _patientDto As New PatientDto
         Dim _PatientCriteria As New Criteria
         Dim _PatientBLL As New PatientBLL
         If ValidatePage() Then
 
             Try
-                Dim Id As Object
+                Dim result As Object
                 If (txtPatientId.Value <> "") Then
                     _AyurDto.PatientNo = txtPatientId.Value
                 End If
                 _PatientCriteria.Add("PtNo", "=", _AyurDto.PatientNo.Trim, "")
 
-                _pateientDto = _PatientBLL.Retrieve(_PatientCriteria).ElementAtOrDefault(0)
+                _patientDto = _PatientBLL.Retrieve(_PatientCriteria).ElementAtOrDefault(0)
 
                 _AyurDto.EquipmentCode = hdnMachineCode.Value
                 _AyurDto.EquipmentTypeCode = hdnEqTypeCode.Value
@@ -717,10 +710,10 @@ Public Class NewAyurAppointment
                     _AyurDto.RefHospCode = cmbRefHospital.SelectedValue
                 End If
                 _AyurDto.PatientName = txtFirstName.Value
-                Dim sAddress = txtAddress.Value.Split(CType(",", Char))
-                If Not _pateientDto Is Nothing Then
-                    _AyurDto.Address1 = _pateientDto.PrAdd1
-                    _AyurDto.Address2 = _pateientDto.PrAdd2
+                Dim sAddress = txtAddress.Value.Split(","c)
+                If Not _patientDto Is Nothing Then
+                    _AyurDto.Address1 = _patientDto.PrAdd1
+                    _AyurDto.Address2 = _patientDto.PrAdd2
                 ElseIf Not sAddress Is Nothing And sAddress.Length > 0 Then
                     _AyurDto.Address1 = sAddress(0)
                     If sAddress.Length > 1 Then _AyurDto.Address2 = sAddress(1)
@@ -787,8 +780,8 @@ Public Class NewAyurAppointment
                 If Request("AppSerial") <> "" AndAlso Request("AppSerial") IsNot Nothing Then
                     _AyurDto.BK_SlNo = CType(Request("AppSerial").Trim, Long)
                 End If
-                Id = AyurBll.SaveRadiologyBooking(_AyurDto)
-                If Id = "Success" Then
+                result = AyurBll.SaveRadiologyBooking(_AyurDto)
+                If result = "Success" Then
                     If Not Request("CopyMode") Is Nothing AndAlso Request("CopyMode") = "X" Then
                         _AyurDto.Cancelled = True
                         _AyurDto.BK_SlNo = CType(Request("AppSerial").Trim, Long)
@@ -798,7 +791,7 @@ Public Class NewAyurAppointment
                     _genFun.RunScript(Me, "ShowError('Info','Data saved successfully');", True)
                     _genFun.RunScript(Me, "setTimeout(function(){window.parent.$('#AppointmentDiv').dialog('close') }, 2000);", False)
                 Else
-                    _genFun.RunScript(Me, "ShowError('Error','" + HttpUtility.JavaScriptStringEncode(Id) + "')", False)
+                    _genFun.RunScript(Me, "ShowError('Error','" + HttpUtility.JavaScriptStringEncode(result) + "')", False)
                 End If
             Catch ex As Exception
                 _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
@@ -814,19 +807,17 @@ Public Class NewAyurAppointment
         Dim oPatientType As New DataTable
         Dim localCssdBll As New CssdBLL
         Dim _PatientDto As New PatientDto
-        Dim _genFun As New GenFunction
         Dim PatId = hidpatno.Value
-        Dim bln As Integer
-        Dim _PatientBLL2 As New PatientBLL
+        Dim nDeathEntries As Integer
         Dim dbTable As DataTable
-        bln = _PatientBLL2.CheckDeathStatus(PatId)
+        nDeathEntries = _PatientBLL.CheckDeathStatus(PatId)
         dbTable = _Salutation.RetrieveAsDt(_Criteria)
         cmbSalutation.DataSource = dbTable
         cmbSalutation.DataTextField = "SaAlias"
         cmbSalutation.DataValueField = "SaCode"
         cmbSalutation.DataBind()
         cmbSalutation.Items.Insert(0, New ListItem("--Select--", 0))
-        If bln > 0 Then
+        If nDeathEntries > 0 Then
             ShowMessage("Patient already entered in Death register unable to take appointment")
             SearchListDiv.Style("Display") = "none"
             txtSearchPatientID.Value = ""
