@@ -1197,11 +1197,11 @@ Public Class ayurveda_newayurappointment_aspx
         ctrl.TemplateControl = Me
         ctrl.SetStaticString(0, vbCrLf & "                            <tr>" & vbCrLf & "                                <td style=""width:220px;max-width:220px;white-space:normal;overflow:hidden;"">" & vbCrLf & "                                    ")
         ctrl.SetStaticString(1, vbCrLf & "                                    ")
-        AddHandler ctrl.DataBinding, AddressOf __DataBind__control41
+        AddHandler ctrl.DataBinding, AddressOf __DataBindingProcedureNameLiteral
         Return ctrl
     End Function
 
-    Public Sub __DataBind__control41(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Sub __DataBindingProcedureNameLiteral(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
         Dim container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
         target.SetDataBoundString(0, System.Convert.ToString(container.DataItem("PROCDNAME"), System.Globalization.CultureInfo.CurrentCulture))
@@ -1213,11 +1213,11 @@ Public Class ayurveda_newayurappointment_aspx
         ctrl.TemplateControl = Me
         CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
         ctrl.ID = "hidpdcode"
-        AddHandler ctrl.DataBinding, AddressOf __DataBinding__control42
+        AddHandler ctrl.DataBinding, AddressOf __DataBindingProcedureCodeHidden
         Return ctrl
     End Function
 
-    Public Sub __DataBinding__control42(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Sub __DataBindingProcedureCodeHidden(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
         Dim container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
         target.Value = System.Convert.ToString(container.DataItem("PDCODE"), System.Globalization.CultureInfo.CurrentCulture)
@@ -1229,11 +1229,11 @@ Public Class ayurveda_newayurappointment_aspx
         ctrl.TemplateControl = Me
         CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
         ctrl.ID = "hidprocdname"
-        AddHandler ctrl.DataBinding, AddressOf __DataBinding__control43
+        AddHandler ctrl.DataBinding, AddressOf __DataBindingProcedureNameHidden
         Return ctrl
     End Function
 
-    Public Sub __DataBinding__control43(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Sub __DataBindingProcedureNameHidden(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
         Dim container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
         target.Value = System.Convert.ToString(container.DataItem("PROCDNAME"), System.Globalization.CultureInfo.CurrentCulture)
@@ -1249,11 +1249,11 @@ Public Class ayurveda_newayurappointment_aspx
         ctrl.ImageUrl = "~/img/cross_close.png"
         ctrl.CssClass = "NewButton"
         CType(ctrl, IAttributeAccessor).SetAttribute("style", "margin-top: 0px;" & vbCrLf & "    padding: 2px;")
-        AddHandler ctrl.DataBinding, AddressOf __DataBinding__control44
+        AddHandler ctrl.DataBinding, AddressOf __DataBindingProcedureDeleteButton
         Return ctrl
     End Function
 
-    Public Sub __DataBinding__control44(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Sub __DataBindingProcedureDeleteButton(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim target As ImageButton = CType(sender, ImageButton)
         Dim container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
         target.CommandArgument = System.Convert.ToString(container.DataItem("PDCODE"), System.Globalization.CultureInfo.CurrentCulture)
